@@ -26,7 +26,11 @@ Partial Public Class MainWindow
 
     Private Sub ItmInfo_Click(sender As Object, e As RoutedEventArgs) Handles itmInfo.Click
 
-        Toolbox.AppendInfoText(CStr(objOpcDa.ReadItemValue("", OPC_SERVER, OPC_DATA_POINT & ".General.Time.DateTime_ActualValue")))
+        Try
+            Toolbox.AppendInfoText(CStr(objOpcDa.ReadItemValue("", OPC_SERVER, OPC_DATA_POINT & ".General.Time.DateTime_ActualValue")))
+        Catch ex As OpcLabs.EasyOpc.OperationModel.OpcException
+            Toolbox.AppendInfoText(ex.Message)
+        End Try
 
     End Sub
 
