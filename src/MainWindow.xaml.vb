@@ -83,7 +83,7 @@ Partial Public Class MainWindow
         AddHandler objOpcDa.ItemChanged, evtXmlDataChanged
         ' TotalMilliseconds is a Double; assigning it to Long rounds to whole milliseconds, e.g.
         ' 1500.6 becomes 1501.
-        lngStartUnix = (DateTime.UtcNow - New DateTime(1970, 1, 1, 0, 0, 0)).TotalMilliseconds
+        lngStartUnix = (DateTime.UtcNow - DateTime.UnixEpoch).TotalMilliseconds
 
         'OPC Subscribe
         Try
