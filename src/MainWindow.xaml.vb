@@ -100,8 +100,6 @@ Partial Public Class MainWindow
 
     Private Sub OnXmlRead(val As Integer) Handles MyClass.FireXmlRead
 
-        Dim intValue = CInt(val)
-
     End Sub
 
     Private Sub XmlOpcDataChanged(ByVal Sender As Object, ByVal e As OpcLabs.EasyOpc.DataAccess.OperationModel.EasyDAItemChangedEventArgs)
@@ -112,7 +110,6 @@ Partial Public Class MainWindow
 
         Dim intFanSpeed As Integer = CInt(objOpcDa.ReadItemValue("", OPC_SERVER, OPC_DATA_POINT & ".General.Fan.Speed"))
         Await Task.Delay(200)
-        Dim intValue = intFanSpeed
 
     End Sub
 
